@@ -7,6 +7,7 @@ Public Class Beds
 
     'This call is required by the Web Form Designer.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+    Dim configurationAppSettings As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader
     Me.SqlSelectCommand1 = New System.Data.SqlClient.SqlCommand
     Me.conBeds = New System.Data.SqlClient.SqlConnection
     Me.SqlInsertCommand1 = New System.Data.SqlClient.SqlCommand
@@ -23,8 +24,7 @@ Public Class Beds
     '
     'conBeds
     '
-    Me.conBeds.ConnectionString = "workstation id=devhost.example;packet size=4096;integrated security=SSPI;data source=" & _
-    "devhost.example;persist security info=False;initial catalog=Cottages"
+    Me.conBeds.ConnectionString = CType(configurationAppSettings.GetValue("conBeds.ConnectionString", GetType(System.String)), String)
     '
     'SqlInsertCommand1
     '

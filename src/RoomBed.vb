@@ -50,6 +50,7 @@ Public Class RoomBed
     Friend WithEvents conRoomDT As System.Data.SqlClient.SqlConnection
     Friend WithEvents daRoomDT As System.Data.SqlClient.SqlDataAdapter
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Dim configurationAppSettings As System.Configuration.AppSettingsReader = New System.Configuration.AppSettingsReader
         Me.SqlSelectCommand1 = New System.Data.SqlClient.SqlCommand
         Me.SqlInsertCommand1 = New System.Data.SqlClient.SqlCommand
         Me.SqlUpdateCommand1 = New System.Data.SqlClient.SqlCommand
@@ -111,8 +112,7 @@ Public Class RoomBed
         '
         'conRoomDT
         '
-        Me.conRoomDT.ConnectionString = "workstation id=devhost.example;packet size=4096;integrated security=SSPI;data source=" & _
-        "devhost.example;persist security info=False;initial catalog=Cottages"
+        Me.conRoomDT.ConnectionString = CType(configurationAppSettings.GetValue("conRoomDT.ConnectionString", GetType(System.String)), String)
         '
         'daRoomDT
         '
