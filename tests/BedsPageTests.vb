@@ -1,4 +1,4 @@
-' Jobs 1 to 3: the Beds page, through the served site.
+' The Beds page, through the served site.
 <Collection("Site")>
 Public Class BedsPageTests
     Private ReadOnly site As Site

@@ -1,4 +1,4 @@
-' Jobs 4 to 6: the Rooms page, the start page, through the served site.
+' The Rooms page, the start page, through the served site.
 <Collection("Site")>
 Public Class RoomsPageTests
     Private ReadOnly site As Site
